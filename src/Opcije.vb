@@ -197,7 +197,7 @@ Public Class Opcije
         End Get
         Set(ByVal value As String)
             _SlanjeMail_Port = value
-            NotifyPropertyChanged("SlanjeMail_Host")
+            NotifyPropertyChanged("SlanjeMail_Port")
         End Set
     End Property
 
@@ -219,7 +219,7 @@ Public Class Opcije
         End Get
         Set(ByVal value As String)
             _SlanjeMail_Lozinka = value
-            NotifyPropertyChanged("SlanjeMail_Adresa")
+            NotifyPropertyChanged("SlanjeMail_Lozinka")
         End Set
     End Property
 
@@ -3234,7 +3234,7 @@ Public Class Opcije
             Else
                 _FakturaMaloprodajnaRekapitulacijaPitaj = 0
             End If
-            NotifyPropertyChanged("DostavnicaIspisSamoKolicinaPitaj")
+            NotifyPropertyChanged("FakturaMaloprodajnaRekapitulacijaPitaj")
         End Set
     End Property
 
@@ -3978,7 +3978,7 @@ Public Class Opcije
         End Get
         Set(value As Boolean)
             _FiskalizacijaPocetakNumeracijaOdJedan = value
-            NotifyPropertyChanged("PocetakNumeracijaOdJedan")
+            NotifyPropertyChanged("FiskalizacijaPocetakNumeracijaOdJedan")
         End Set
     End Property
 
