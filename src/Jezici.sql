@@ -1,0 +1,1 @@
+CREATE TABLE Opcije (IDTvrtka INTEGER, OpcijeString TEXT);
