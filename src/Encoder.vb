@@ -18,12 +18,13 @@ Public Class Encoder
         Using alg As Aes = Aes.Create()
             alg.Key = mKljuc
             alg.GenerateIV()
+            Dim iv As Byte() = alg.IV
             Using enc As ICryptoTransform = alg.CreateEncryptor()
                 Dim podaci As Byte() = Encoding.UTF8.GetBytes(text)
                 Dim sifra As Byte() = enc.TransformFinalBlock(podaci, 0, podaci.Length)
-                Dim rezultat(alg.IV.Length + sifra.Length - 1) As Byte
-                alg.IV.CopyTo(rezultat, 0)
-                sifra.CopyTo(rezultat, alg.IV.Length)
+                Dim rezultat(iv.Length + sifra.Length - 1) As Byte
+                iv.CopyTo(rezultat, 0)
+                sifra.CopyTo(rezultat, iv.Length)
                 Return Convert.ToBase64String(rezultat)
             End Using
         End Using
