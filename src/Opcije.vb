@@ -3372,12 +3372,12 @@ Public Class Opcije
                 ' While a load is running, no nested reload is started.
                 If Not ucitavam Then UcitajSetings()
             Else
-                ' Only the per-company file decides between reload and save; a database row for
-                ' this id is not checked here. A reload still prefers the database row.
-                If IO.File.Exists(mAppPath & "\" & _IDFirme.ToString & "\config.xml") Then
+                ' A per-company file or a database row for this id means the company exists, and
+                ' it is reloaded. A reload prefers the database row.
+                If IO.File.Exists(mAppPath & "\" & _IDFirme.ToString & "\config.xml") OrElse UcitajOpcijeBaza(New XmlDocument) Then
                     If Not ucitavam Then UcitajSetings()
                 Else
-                    ' With no per-company file, the values currently in memory are saved under the
+                    ' With neither, the values currently in memory are saved under the
                     ' new id. A new company therefore starts as a copy of the settings that were
                     ' active.
                     SpremiSettings()

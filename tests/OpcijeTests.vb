@@ -26,6 +26,8 @@ Public Class OpcijeTests
 
         o.IDFirme = 0
         Assert.Equal(10, o.RacunRokPlacanja)
+        o.IDFirme = 3
+        Assert.Equal(33, o.RacunRokPlacanja)
     End Sub
 
     <Fact>
