@@ -2838,18 +2838,18 @@ Public Class Opcije
         End Set
     End Property
 
-    Dim _ToolStripDockDdesno As Byte = 0
+    Dim _ToolStripDockDesno As Byte = 0
     Public Property ToolStripDockDesno() As Boolean
         Get
             ' Inverted storage: the field value 0 means True, so the default 0 means docked to the
             ' right. The XML holds the Boolean property, so the inversion stays internal.
-            Return If(_ToolStripDockDdesno = 0, True, False)
+            Return If(_ToolStripDockDesno = 0, True, False)
         End Get
         Set(ByVal value As Boolean)
             If value = True Then
-                _ToolStripDockDdesno = 0
+                _ToolStripDockDesno = 0
             Else
-                _ToolStripDockDdesno = 1
+                _ToolStripDockDesno = 1
             End If
         End Set
     End Property
@@ -3534,13 +3534,13 @@ Public Class Opcije
     ''' Persisted as FontConverter invariant text. If that text cannot be read back, this default
     ''' font stays.
     ''' </summary>
-    Dim _IzvjestaFontM As Font = New Font("Tahoma", 9, FontStyle.Regular)
+    Dim _IzvjestajFontM As Font = New Font("Tahoma", 9, FontStyle.Regular)
     Public Property IzvjestajFontM() As Font
         Get
-            Return _IzvjestaFontM
+            Return _IzvjestajFontM
         End Get
         Set(ByVal value As Font)
-            _IzvjestaFontM = value
+            _IzvjestajFontM = value
         End Set
     End Property
 
