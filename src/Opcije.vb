@@ -4356,7 +4356,7 @@ Public Class Opcije
             ' load are ignored.
             ucitavam = True
             XMLDOK = New XmlDocument
-            Dim uceni_iz_baze As Boolean = False
+            Dim ucitano_iz_baze As Boolean = False
             Dim PATH_FILENAME As String = String.Empty
             ' An explicit file skips the database entirely, even when a database row exists.
             If file_name IsNot Nothing Then
@@ -4365,8 +4365,8 @@ Public Class Opcije
                 ' The database row for _IDFirme takes precedence. No row, an empty value, or an
                 ' unreadable database makes this False, and the per-company or root config.xml is
                 ' used instead.
-                uceni_iz_baze = UcitajOpcijeBaza(XMLDOK)
-                If uceni_iz_baze = False Then
+                ucitano_iz_baze = UcitajOpcijeBaza(XMLDOK)
+                If ucitano_iz_baze = False Then
                     If _IDFirme = 0 Then
                         PATH_FILENAME = mAppPath & "\config.xml"
                     Else
@@ -4375,7 +4375,7 @@ Public Class Opcije
                 End If
             End If
 
-            If uceni_iz_baze = False Then
+            If ucitano_iz_baze = False Then
                 ' If the file is missing, XMLDOK stays empty. UcitajXmlOpcije then throws on the
                 ' empty document, the catch swallows it, and all properties keep their defaults.
                 If IO.File.Exists(PATH_FILENAME) = True Then
@@ -4393,7 +4393,7 @@ Public Class Opcije
             ' once. That puts them into the database, or back into the default file if the
             ' database save fails. The flag must be cleared first, or SpremiSettings would exit
             ' immediately.
-            If uceni_iz_baze = False Then
+            If ucitano_iz_baze = False Then
                 ucitavam = False
                 SpremiSettings()
             End If
@@ -4499,9 +4499,9 @@ Public Class Opcije
         Using connection As New SQLiteConnection(ConnString)
             Try
                 connection.Open()
-                Dim commnad As New SQLiteCommand("SELECT OpcijeString FROM Opcije WHERE IDTvrtka = @IDTvrtka", connection)
-                commnad.Parameters.AddWithValue("@IDTvrtka", _IDFirme)
-                Dim returnValue As Object = commnad.ExecuteScalar()
+                Dim command As New SQLiteCommand("SELECT OpcijeString FROM Opcije WHERE IDTvrtka = @IDTvrtka", connection)
+                command.Parameters.AddWithValue("@IDTvrtka", _IDFirme)
+                Dim returnValue As Object = command.ExecuteScalar()
                 ' ExecuteScalar gives Nothing when no row exists for this company.
                 If returnValue Is Nothing Then
                     Return False
