@@ -4306,7 +4306,7 @@ Public Class Opcije
     ''' copied, so it cannot replace a good backup. Errors are ignored, so a failed backup never
     ''' blocks the save. The return value is always 0.
     ''' </summary>
-    Private Function NapraviBackupOpcija(ByVal strFajlName As [String]) As Integer
+    Private Function NapraviBackupOpcija(ByVal strFajlName As String) As Integer
         Try
             If File.Exists(strFajlName) = True Then
                 Dim fi As FileInfo = New FileInfo(strFajlName)
@@ -4470,7 +4470,7 @@ Public Class Opcije
                                 fld.SetValue(Me, nova_boja, Nothing)
                             End If
                         Case "System.Drawing.Font"
-                            Dim NoviFont As Drawing.Font = FontUcitajFont(attri.Value.ToString)
+                            Dim NoviFont As Drawing.Font = FontUcitajFont(attri.Value)
                             ' FontUcitajFont returns Nothing for an empty or unparsable string.
                             ' The current font is then kept.
                             If NoviFont IsNot Nothing Then
